@@ -4,8 +4,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.IO
 <Serializable(), _
-ComClass(ODAMeasResults.ClassId, ODAMeasResults.InterfaceId), _
-ClassInterface(ClassInterfaceType.None)> Public Class ODAMeasResults
+ComClass(ODAMeasResults.ClassId, ODAMeasResults.InterfaceId)> Public Class ODAMeasResults
     Inherits ODABaseResults
 
     ''' <summary>
@@ -82,8 +81,7 @@ ClassInterface(ClassInterfaceType.None)> Public Class ODAMeasResults
 End Class
 
 <Serializable(), _
-ComClass(ODAConfiguration.ClassId, ODAConfiguration.InterfaceId), _
-ClassInterface(ClassInterfaceType.None)> _
+ComClass(ODAConfiguration.ClassId, ODAConfiguration.InterfaceId)> _
 Public Class ODAConfiguration
     Public Const ClassId As String = "878FE084-ADA8-4087-B188-F0EF18313ED3"
     Public Const InterfaceId As String = "FC184789-8543-4C8E-9D52-8E57F917DADC"
@@ -105,8 +103,7 @@ Public Class ODAConfiguration
 End Class
 
 <Serializable(), _
-ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId), _
-ClassInterface(ClassInterfaceType.None)> Public Class ODABaseResults
+ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId)> Public Class ODABaseResults
 
     ' Add a new GUID element to these constants
     Public Const ClassId As String = "B797C2B8-D308-4CAD-9800-F088EE871F07"
@@ -265,8 +262,7 @@ ClassInterface(ClassInterfaceType.None)> Public Class ODABaseResults
 End Class
 
 <Serializable(), _
-ComClass(ODAXAxis.ClassId, ODAXAxis.InterfaceId), _
-ClassInterface(ClassInterfaceType.None)> Public Class ODAXAxis
+ComClass(ODAXAxis.ClassId, ODAXAxis.InterfaceId)> Public Class ODAXAxis
 
     Public Const ClassId As String = "A9DB7DEF-EFAB-4FC3-B570-1CB72F93D199"
     Public Const InterfaceId As String = "42DF1E8B-E595-45DC-8561-4C6D4CDC72AB"
@@ -449,7 +445,7 @@ ClassInterface(ClassInterfaceType.None)> Public Class ODAXAxis
 End Class
 
 <ComClass(ODATriggerMode.ClassId, ODATriggerMode.InterfaceId), _
-ClassInterface(ClassInterfaceType.None), Serializable()> _
+Serializable()> _
 Public Class ODATriggerMode
 
     Public Const ClassId As String = "24C8CB95-FF73-489E-AA12-9523397BB2A3"
@@ -483,8 +479,7 @@ Public Class ODATriggerMode
 End Class
 
 <Serializable(), _
-   ComClass(ODATLS.ClassId, ODATLS.InterfaceId), _
-   ClassInterface(ClassInterfaceType.None)> _
+   ComClass(ODATLS.ClassId, ODATLS.InterfaceId)> _
    Public Class ODATLS
 
     Public Const ClassId As String = "631587CC-EFD1-49CB-9B04-08FB84B0A9FB"
