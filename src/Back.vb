@@ -246,10 +246,11 @@ ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId)> Public Class ODABa
 
             Catch ex As Exception
                 Console.WriteLine(j.ToString() + "Loop Err:" + ex.ToString())
+                j = j + 1
             End Try
-            ' The loop also stores and counts the end-of-file read, so j ends two past the last
-            ' value index. For a three-line file j reaches 4, and ReDim Preserve d(2) keeps
-            ' exactly three values.
+            ' The loop also stores and counts the end-of-file read, and the Catch counts the line
+            ' that did not parse, so j ends two past the last value index. For a three-line file
+            ' j reaches 4, and ReDim Preserve d(2) keeps exactly three values.
             j = j - 2
             ReDim Preserve d(j)
             Console.WriteLine("Length is: " + d.Length.ToString())
