@@ -31,7 +31,7 @@ Public Class clsINIFile
     Private m_lLastReturnCode As Long
 
     Public Function GetINIFileKeys(ByVal Header As String, _
-                                   ByVal Keys() As String, _
+                                   ByRef Keys() As String, _
                                    ByVal Filename As String, _
                                    ByVal AnyError As Exception) As Long
         Try
