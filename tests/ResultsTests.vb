@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection.Emit
 Imports Xunit
 
 ''' <summary>
@@ -7,22 +6,6 @@ Imports Xunit
 ''' the remoting URL.
 ''' </summary>
 Public Class ResultsTests
-
-    ''' <summary>
-    ''' The folder path string that DoSimulationMode reads from: the first string literal of its
-    ''' body.
-    ''' </summary>
-    Private Shared Function SimulationFolder() As String
-        Dim method = GetType(ODAMeasResults).GetMethod("DoSimulationMode")
-        Dim il = method.GetMethodBody().GetILAsByteArray()
-        Dim i As Integer
-        For i = 0 To il.Length - 5
-            If il(i) = OpCodes.Ldstr.Value AndAlso il(i + 4) = &H70 Then
-                Return method.Module.ResolveString(BitConverter.ToInt32(il, i + 1))
-            End If
-        Next
-        Return Nothing
-    End Function
 
     <Fact>
     Public Sub SimulationModeLoadsPort1Traces()
