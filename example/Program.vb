@@ -31,8 +31,9 @@ Module Program
         Dim folder = Path.Combine(Path.GetTempPath(), "dispersion-example")
         Directory.CreateDirectory(folder)
         Directory.SetCurrentDirectory(folder)
+        Dim target = SimulationFolder()
         For Each shipped In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DryLab"))
-            File.Copy(shipped, SimulationFolder() & Path.GetFileName(shipped), True)
+            File.Copy(shipped, target & Path.GetFileName(shipped), True)
         Next
         Dim results As New ODAMeasResults
         results.DoSimulationMode()

@@ -118,7 +118,6 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
     const char *value = def ? def : "";
     struct place p;
     find(data, length, section, key, &p);
-    count = (long)strlen(value);
     if (key == NULL) {
         /* Each key name ends in a null, and one more null ends the list; the count leaves it out. */
         count = 0;
@@ -136,6 +135,7 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
         free(data);
         return (int)count;
     }
+    count = (long)strlen(value);
     if (p.key_start >= 0) {
         value = data + p.value_start;
         count = p.value_end - p.value_start;
@@ -156,10 +156,10 @@ int WritePrivateProfileStringA(const char *section, const char *key, const char 
     long length, cut_from, keep_from;
     char *data = read_file(filename, &length);
     FILE *f;
-    int written;
+    int written, deleting = key == NULL || value == NULL;
     struct place p;
     find(data, length, section, key, &p);
-    if (key == NULL || value == NULL) {
+    if (deleting) {
         /* Deletes the section, or the key's line; a missing one leaves the file as it was. */
         cut_from = key == NULL ? p.section_start : p.key_start;
         keep_from = key == NULL ? p.section_end : p.key_end;
@@ -179,9 +179,9 @@ int WritePrivateProfileStringA(const char *section, const char *key, const char 
         return 0;
     }
     fwrite(data, 1, cut_from, f);
-    if (key != NULL && value != NULL && p.key_start >= 0) {
+    if (!deleting && p.key_start >= 0) {
         fputs(value, f);
-    } else if (key != NULL && value != NULL) {
+    } else if (!deleting) {
         if (cut_from > 0 && data[cut_from - 1] != '\n')
             fputc('\n', f);
         if (p.section_start < 0)
