@@ -33,7 +33,7 @@ Public Class clsINIFile
     Public Function GetINIFileKeys(ByVal Header As String, _
                                    ByRef Keys() As String, _
                                    ByVal Filename As String, _
-                                   ByVal AnyError As Exception) As Long
+                                   ByRef AnyError As Exception) As Long
         Try
 
             Dim i, TotalCharactersReturned, KeyCount As Long
@@ -73,7 +73,7 @@ Public Class clsINIFile
                             ByVal VariableName As String, _
                             ByVal Value As String, _
                             ByVal Filename As String, _
-                            ByVal AnyError As Exception)
+                            ByRef AnyError As Exception)
         Try
             ' A Nothing VariableName deletes the whole section, and a Nothing Value deletes the
             ' key.
@@ -87,7 +87,7 @@ Public Class clsINIFile
                                  ByVal VariableName As String, _
                                  ByVal DefaultValue As String, _
                                  ByVal Filename As String, _
-                                 ByVal AnyError As Exception) As String
+                                 ByRef AnyError As Exception) As String
         Dim RetLen As Long
         Dim RetString As String
         Dim BufferLen As Integer
