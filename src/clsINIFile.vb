@@ -12,7 +12,7 @@ Public Class clsINIFile
     Private Declare Function GetPrivateProfileString Lib "kernel32" Alias _
     "GetPrivateProfileStringA" ( _
     ByVal lpApplicationName As String, _
-    ByVal lpKeyName As String, _
+    <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
     ByVal lpDefault As String, _
     ByVal lpReturnedString As String, _
     ByVal nSize As Integer, _
@@ -20,8 +20,8 @@ Public Class clsINIFile
     Private Declare Function WritePrivateProfileString Lib "kernel32" Alias _
     "WritePrivateProfileStringA" ( _
     ByVal lpApplicationName As String, _
-    ByVal lpKeyName As String, _
-    ByVal lpString As String, _
+    <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+    <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
     ByVal lpFileName As String) As Integer
 
     Private m_sPath As String
@@ -77,7 +77,9 @@ Public Class clsINIFile
         Try
             ' A Nothing VariableName deletes the whole section, and a Nothing Value deletes the
             ' key.
-            WritePrivateProfileString(Heading, VariableName, Value, Filename)
+            If WritePrivateProfileString(Heading, VariableName, Value, Filename) = 0 Then
+                Throw New System.ComponentModel.Win32Exception()
+            End If
         Catch ex As Exception
             AnyError = ex
         End Try

@@ -7,7 +7,7 @@ Imports Xunit
 Public Class IniFileTests
 
     <Fact>
-    Public Sub PutThenGetINIStringInTwoSections()
+    Public Sub PutGetListAndDeleteINIValuesInTwoSections()
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Dim filename = Path.Combine(folder, "settings.ini")
         Directory.CreateDirectory(folder)
@@ -21,6 +21,15 @@ Public Class IniFileTests
             Assert.Equal("-5", ini.GetINIString("TLS", "Power", "", filename, Nothing))
             Assert.Equal("Specify", ini.GetINIString("Length", "Mode", "", filename, Nothing))
             Assert.Equal("none", ini.GetINIString("Length", "Index", "none", filename, Nothing))
+
+            Dim keys() As String = Nothing
+            Dim err As Exception = Nothing
+            ini.PutINIString("TLS", "Wavelength", Nothing, filename, err)
+            Assert.Equal(1L, ini.GetINIFileKeys("TLS", keys, filename, err))
+            Assert.Equal("Power", keys(0))
+            Assert.Null(err)
+            ini.PutINIString("TLS", "Power", "4", Path.Combine(folder, "missing", "settings.ini"), err)
+            Assert.IsType(Of System.ComponentModel.Win32Exception)(err)
         Finally
             Directory.Delete(folder, True)
         End Try

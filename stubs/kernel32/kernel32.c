@@ -4,8 +4,7 @@
  * Mono finds it for "kernel32". It reads and writes the named INI file for real. Section and key
  * names match in any case of letters; spaces around names and values are dropped. A null key
  * name lists the section's keys (Get) or deletes the section (Write); a null value deletes the
- * key. Under Mono a Nothing string argument reaches this code, and Mono then throws
- * NullReferenceException on the way back, which clsINIFile's Catch takes.
+ * key. A write that fails returns 0.
  */
 #include <ctype.h>
 #include <stdio.h>
