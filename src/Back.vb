@@ -224,10 +224,9 @@ ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId)> Public Class ODABa
         Dim s As String
         Dim sr As StreamReader
         Dim d() As Double
-        ' Any error outside the read loop, such as a missing file, is swallowed, and the function
-        ' then returns Nothing.
+        ' Any error outside the read loop, such as a missing file, goes on to the caller.
         Try
-            i.OpenRead(filename)
+            i.OpenRead(filename).Close()
             fs = New FileStream(filename, FileMode.Open, FileAccess.Read)
             sr = New StreamReader(fs)
             j = 0
@@ -248,6 +247,7 @@ ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId)> Public Class ODABa
                 Console.WriteLine(j.ToString() + "Loop Err:" + ex.ToString())
                 j = j + 1
             End Try
+            sr.Close()
             ' The loop also stores and counts the end-of-file read, and the Catch counts the line
             ' that did not parse, so j ends two past the last value index. For a three-line file
             ' j reaches 4, and ReDim Preserve d(2) keeps exactly three values.
@@ -256,7 +256,7 @@ ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId)> Public Class ODABa
             Console.WriteLine("Length is: " + d.Length.ToString())
             LoadFromTabDelimFile = d
         Catch exLoad As Exception
-            ' Hmmmm. Now what?
+            Throw
         End Try
     End Function
 
@@ -698,7 +698,7 @@ End Class
             ' The maximum is kept at 52 so the output is not driven to its upper limit.
             m_ValidAttenuationOutput2.LimitMax = 52 'do not want to drive to upper limit
             m_ValidAttenuationOutput2.StepRPG = 0.1
-            m_ValidAttenuationOutput2.StepRPG = 1
+            m_ValidAttenuationOutput2.StepButton = 1
             ' The default is written to the field directly. The property setter would accept it
             ' anyway, since 0 lies within 0 to 52.
             m_AttenuationOutput2 = m_ValidAttenuationOutput2.DefaultValue

@@ -39,8 +39,10 @@ Public Class ResultsTests
             File.WriteAllLines(filename, {"1.5", "2.5", "x", "3.5"})
             Dim results As New ODABaseResults
             Assert.Equal(New Double() {1.5, 2.5}, results.LoadFromTabDelimFile(filename))
+            File.WriteAllLines(filename, {"Gain", "1.5"})
+            Assert.Empty(results.LoadFromTabDelimFile(filename))
             File.Delete(filename)
-            Assert.Null(results.LoadFromTabDelimFile(filename))
+            Assert.Throws(Of FileNotFoundException)(Function() results.LoadFromTabDelimFile(filename))
         Finally
             File.Delete(filename)
         End Try
