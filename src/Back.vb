@@ -218,7 +218,6 @@ ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId)> Public Class ODABa
     End Sub
 
     Public Function LoadFromTabDelimFile(ByVal filename As String) As Double()
-        Dim i As File
         Dim fs As FileStream
         Dim j As Integer
         Dim s As String
@@ -226,7 +225,7 @@ ComClass(ODABaseResults.ClassId, ODABaseResults.InterfaceId)> Public Class ODABa
         Dim d() As Double
         ' Any error outside the read loop, such as a missing file, goes on to the caller.
         Try
-            i.OpenRead(filename).Close()
+            File.OpenRead(filename).Close()
             fs = New FileStream(filename, FileMode.Open, FileAccess.Read)
             sr = New StreamReader(fs)
             j = 0
