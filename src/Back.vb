@@ -374,11 +374,9 @@ ComClass(ODAXAxis.ClassId, ODAXAxis.InterfaceId)> Public Class ODAXAxis
         ' This sub will attempt to calculate Start/Stop/Number of Increment parameters to accomodate the
         ' in  AttemptedValue.  The change to the specified parameter will take precedence,
         ' but subject to the limits of both parameters and the field strength limits.
-        Dim OrigValue As Double
         Dim MinWL As Double
         Dim MaxWL As Double
         Dim MinIncrement As Double
-        Dim MaxIncrement As Double
         Dim OrigStartWL As Double
         Dim OrigStopWL As Double
         Dim OrigRes As Double
@@ -387,7 +385,6 @@ ComClass(ODAXAxis.ClassId, ODAXAxis.InterfaceId)> Public Class ODAXAxis
         MinWL = m_ValidXAxisStartStop.LimitMin
         MaxWL = m_ValidXAxisStartStop.LimitMax
         MinIncrement = m_Parent.Resolution.ValidIncrementSteppedMode.LimitMin
-        MaxIncrement = m_Parent.Resolution.ValidIncrementSteppedMode.LimitMax
 
         OrigStartWL = m_XAxisStart
         OrigStopWL = m_XAxisStop

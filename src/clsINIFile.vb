@@ -36,7 +36,7 @@ Public Class clsINIFile
                                    ByRef AnyError As Exception) As Long
         Try
 
-            Dim i, TotalCharactersReturned, KeyCount As Long
+            Dim TotalCharactersReturned, KeyCount As Long
             Dim StartPosition, NULLPosn As Integer
             Dim BufferLength As Integer
             Dim Buffer As String
