@@ -377,28 +377,28 @@ ComClass(ODAXAxis.ClassId, ODAXAxis.InterfaceId)> Public Class ODAXAxis
         Dim MinWL As Double
         Dim MaxWL As Double
         Dim MinIncrement As Double
-        Dim OrigStartWL As Double
-        Dim OrigStopWL As Double
-        Dim OrigRes As Double
+        Dim NewStartWL As Double
+        Dim NewStopWL As Double
+        Dim NewIncrement As Double
         Dim CoupleException As ODAValidationException = Nothing
 
         MinWL = m_ValidXAxisStartStop.LimitMin
         MaxWL = m_ValidXAxisStartStop.LimitMax
         MinIncrement = m_Parent.Resolution.ValidIncrementSteppedMode.LimitMin
 
-        OrigStartWL = m_XAxisStart
-        OrigStopWL = m_XAxisStop
-        OrigRes = m_Parent.Resolution.IncrementSteppedMode
+        NewStartWL = m_XAxisStart
+        NewStopWL = m_XAxisStop
+        NewIncrement = m_Parent.Resolution.IncrementSteppedMode
 
         Try
 
             Select Case CoupledParameter
                 Case eCoupledParameter.StartWL
-                    ' The Orig locals go to ODASettings and are written back below, so any value
+                    ' The New locals go to ODASettings and are written back below, so any value
                     ' ChangeStart or ChangeStop adjusts is what ends up stored.
-                    ODASettings.ChangeStart(AttemptedValue, OrigStartWL, OrigStopWL, OrigRes, MinWL, MaxWL, MinIncrement)
+                    ODASettings.ChangeStart(AttemptedValue, NewStartWL, NewStopWL, NewIncrement, MinWL, MaxWL, MinIncrement)
                 Case eCoupledParameter.StopWL
-                    ODASettings.ChangeStop(AttemptedValue, OrigStartWL, OrigStopWL, OrigRes, MinWL, MaxWL, MinIncrement)
+                    ODASettings.ChangeStop(AttemptedValue, NewStartWL, NewStopWL, NewIncrement, MinWL, MaxWL, MinIncrement)
                 Case eCoupledParameter.WLIncrement
                     Throw (New ApplicationException("ODAXAxis is not responsible for changing stepped mode wavelength increment"))
             End Select
@@ -413,13 +413,13 @@ ComClass(ODAXAxis.ClassId, ODAXAxis.InterfaceId)> Public Class ODAXAxis
         End Try
 
         ' Once it is all calculated, make the assignnments with no coupling
-        m_XAxisStart = OrigStartWL
-        m_XAxisStop = OrigStopWL
+        m_XAxisStart = NewStartWL
+        m_XAxisStop = NewStopWL
 
 
         ' This uses the setter without coupling so that storing the increment does not start a new
         ' round of coupled changes.
-        m_Parent.Resolution.SetIncrementSteppedModeWithoutCoupling(OrigRes)
+        m_Parent.Resolution.SetIncrementSteppedModeWithoutCoupling(NewIncrement)
         If Not (CoupleException Is Nothing) Then
             Throw CoupleException
         End If
